@@ -204,7 +204,7 @@ Partial Class OP_PettyCash
                         btnPrint.Disabled = False
                         btDelete.Disabled = True
                         Clear()
-                        lbldate.InnerText = OPPettyCashBLL.GetDate()
+                        lbldate.InnerText = _genFun.GetDateString(OPPettyCashBLL.GetDate(), "dd/MM/yyyy")
                         lblpettycashno.InnerText = OPPettyCashBLL.GePettyCashNo(Session("HoCode"))
                         RunScript("ShowError('Info','Data updated successfully')")
                     Else
