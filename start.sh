@@ -4,7 +4,7 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 root=$PWD run=$PWD/.run site=$PWD/.run/site db=$PWD/.run/db
-export PATH="$(pg_config --bindir):$PATH"
+pg=$(pg_config --bindir)
 
 dotnet build src/App.vbproj -nologo -v q
 dotnet build stubs/Stubs.vbproj -nologo -v q
@@ -17,17 +17,20 @@ cp src/bin/*.dll stubs/bin/Stubs.dll "$site/bin/"
 pids=()
 stop() {
     kill "${pids[@]}" 2>/dev/null || true
-    su postgres -c "pg_ctl -D '$db' -m fast stop" >/dev/null 2>&1 || true
+    su postgres -c "'$pg/pg_ctl' -D '$db' -m fast stop" >/dev/null 2>&1 || true
 }
 trap stop EXIT
 trap "exit 130" INT TERM
 
 if [ ! -d "$db" ]; then
+    d=$root  # the postgres user must reach the checkout
+    until su postgres -c "test -x '$root'" || [ "$d" = / ]; do chmod o+x "$d"; d=$(dirname "$d"); done
     mkdir -p "$db" && chown postgres "$db"
-    su postgres -c "initdb -D '$db' -U postgres -A trust" >/dev/null
+    su postgres -c "'$pg/initdb' -D '$db' -U postgres -A trust" >/dev/null
+    printf "port = 5433\nlisten_addresses = '127.0.0.1'\nunix_socket_directories = ''\n" >> "$db/postgresql.conf"
     fresh=1
 fi
-su postgres -c "pg_ctl -D '$db' -l '$db/log' -w -o '-p 5433 -k /tmp -c listen_addresses=127.0.0.1' start" >/dev/null
+su postgres -c "'$pg/pg_ctl' -D '$db' -l '$db/log' -w start" >/dev/null
 if [ -n "${fresh:-}" ]; then
     psql -q -h 127.0.0.1 -p 5433 -U postgres -c 'CREATE DATABASE pettycash'
     psql -q -h 127.0.0.1 -p 5433 -U postgres -d pettycash -v ON_ERROR_STOP=1 -f db/schema.sql
@@ -68,7 +71,7 @@ CONF
 nginx -e "$run/nginx.log" -c "$run/nginx.conf" &
 pids+=($!)
 
-curl -s --retry 30 --retry-connrefused --retry-delay 2 http://127.0.0.1:8080/login.aspx > /dev/null
+curl -s --retry 60 --retry-connrefused --retry-delay 2 http://127.0.0.1:8080/login.aspx > /dev/null
 if [ "${1:-}" = test ]; then
     dotnet test tests/Tests.vbproj -nologo
 else
