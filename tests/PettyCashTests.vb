@@ -56,6 +56,7 @@ Public Class PettyCashTests
         Dim slno As String = SaveEntry(browser)
         browser.Open("pettycash.aspx?pccslno=" & slno).Post("txtAmount", "300", "hidReason", "wrong fare")
         Assert.Contains("Data updated successfully", browser.Html)
+        Assert.Equal(Browser.Db("SELECT to_char(localtimestamp, 'DD/MM/YYYY')"), browser.Value("lbldate"))
         Assert.Equal("300.000", Entry(slno, "pcn_amount"))
         Assert.Equal("M|wrong fare|PAYMENT D002 250.50|PAYMENT D002 300.00", Browser.Db("SELECT concat_ws('|', apc_action, apc_reason, apc_before, apc_after) FROM app_log WHERE apc_docno = $1 ORDER BY apl_id DESC LIMIT 1", Entry(slno, "pc_no")))
     End Sub
