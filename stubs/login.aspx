@@ -1,6 +1,6 @@
+<%-- Stand-in sign-in: sign-in is another part of the larger program. It checks no password. --%>
 <%@ Page CodeBehind="login.aspx.vb" Inherits="StubLogin" AutoEventWireup="false" %>
 <!DOCTYPE html>
-<!-- Stand-in sign-in: sign-in is another part of the larger program. It checks no password. -->
 <html>
 <head><title>Sign in (stand-in)</title></head>
 <body>

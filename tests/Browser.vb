@@ -31,8 +31,7 @@ Public Class Browser
                 form(name) = WebUtility.HtmlDecode(m.Groups(3).Value)
             Else
                 Dim options As String = Html.Substring(m.Index, Html.IndexOf("</select>", m.Index) - m.Index)
-                Dim chosen As Match = Regex.Match(options, "<option (?:selected=""selected"" )?value=""([^""]*)""")
-                If options.Contains("selected=") Then chosen = Regex.Match(options, "selected=""selected"" value=""([^""]*)""")
+                Dim chosen As Match = Regex.Match(options, If(options.Contains("selected="), "selected=""selected""", "<option") & " value=""([^""]*)""")
                 If chosen.Success Then form(name) = chosen.Groups(1).Value
             End If
         Next

@@ -13,6 +13,11 @@ Public Class PettyCashTests
         Return Browser.Db("SELECT " & column & " FROM petty_cash WHERE pcc_slno = $1", slno)
     End Function
 
+    ' The columns of the entry's newest audit row, joined by "|".
+    Private Shared Function LastLog(slno As String, columns As String) As String
+        Return Browser.Db("SELECT concat_ws('|', " & columns & ") FROM app_log WHERE apc_docno = $1 ORDER BY apl_id DESC LIMIT 1", Entry(slno, "pc_no"))
+    End Function
+
     <Fact>
     Public Sub SignInGate()
         Dim browser As Browser = New Browser("").Open("pettycash.aspx?Module=PB")
@@ -58,7 +63,7 @@ Public Class PettyCashTests
         Assert.Contains("Data updated successfully", browser.Html)
         Assert.Equal(Browser.Db("SELECT to_char(localtimestamp, 'DD/MM/YYYY')"), browser.Value("lbldate"))
         Assert.Equal("300.000", Entry(slno, "pcn_amount"))
-        Assert.Equal("M|wrong fare|PAYMENT D002 250.50|PAYMENT D002 300.00", Browser.Db("SELECT concat_ws('|', apc_action, apc_reason, apc_before, apc_after) FROM app_log WHERE apc_docno = $1 ORDER BY apl_id DESC LIMIT 1", Entry(slno, "pc_no")))
+        Assert.Equal("M|wrong fare|PAYMENT D002 250.50|PAYMENT D002 300.00", LastLog(slno, "apc_action, apc_reason, apc_before, apc_after"))
     End Sub
 
     <Fact>
@@ -68,7 +73,7 @@ Public Class PettyCashTests
         browser.Open("pettycash.aspx?pccslno=" & slno).Post("hdnedit", "D", "hidReason", "duplicate")
         Assert.Equal("Cancelled", browser.Value("lblCancel"))
         Assert.Equal("C", Entry(slno, "pcc_cancel"))
-        Assert.Equal("C|duplicate", Browser.Db("SELECT concat_ws('|', apc_action, apc_reason) FROM app_log WHERE apc_docno = $1 ORDER BY apl_id DESC LIMIT 1", Entry(slno, "pc_no")))
+        Assert.Equal("C|duplicate", LastLog(slno, "apc_action, apc_reason"))
     End Sub
 
     <Fact>
