@@ -9,6 +9,13 @@ Public Class PettyCashTests
         Return browser.Value("hdnslno")
     End Function
 
+    ' Saves a new entry and opens it as ?pccslno= does; returns its serial.
+    Private Shared Function SaveAndOpen(browser As Browser) As String
+        Dim slno As String = SaveEntry(browser)
+        browser.Open("pettycash.aspx?pccslno=" & slno)
+        Return slno
+    End Function
+
     Private Shared Function Entry(slno As String, column As String) As String
         Return Browser.Db("SELECT " & column & " FROM petty_cash WHERE pcc_slno = $1", slno)
     End Function
@@ -47,8 +54,7 @@ Public Class PettyCashTests
     <Fact>
     Public Sub OpenSavedEntry()
         Dim browser As New Browser()
-        Dim slno As String = SaveEntry(browser)
-        browser.Open("pettycash.aspx?pccslno=" & slno)
+        SaveAndOpen(browser)
         Assert.Equal("Dr. Vikram Nair", browser.Value("txtdoctor"))
         Assert.Equal("250.50", browser.Value("txtAmount"))
         Assert.Equal("E", browser.Value("hdnedit"))
@@ -58,8 +64,8 @@ Public Class PettyCashTests
     <Fact>
     Public Sub EditWritesAuditRow()
         Dim browser As New Browser()
-        Dim slno As String = SaveEntry(browser)
-        browser.Open("pettycash.aspx?pccslno=" & slno).Post("txtAmount", "300", "hidReason", "wrong fare")
+        Dim slno As String = SaveAndOpen(browser)
+        browser.Post("txtAmount", "300", "hidReason", "wrong fare")
         Assert.Contains("Data updated successfully", browser.Html)
         Assert.Equal(Browser.Db("SELECT to_char(localtimestamp, 'DD/MM/YYYY')"), browser.Value("lbldate"))
         Assert.Equal("300.000", Entry(slno, "pcn_amount"))
@@ -69,8 +75,8 @@ Public Class PettyCashTests
     <Fact>
     Public Sub CancelWritesAuditRow()
         Dim browser As New Browser()
-        Dim slno As String = SaveEntry(browser)
-        browser.Open("pettycash.aspx?pccslno=" & slno).Post("hdnedit", "D", "hidReason", "duplicate")
+        Dim slno As String = SaveAndOpen(browser)
+        browser.Post("hdnedit", "D", "hidReason", "duplicate")
         Assert.Equal("Cancelled", browser.Value("lblCancel"))
         Assert.Equal("C", Entry(slno, "pcc_cancel"))
         Assert.Equal("C|duplicate", LastLog(slno, "apc_action, apc_reason"))
@@ -89,8 +95,8 @@ Public Class PettyCashTests
     <Fact>
     Public Sub CancelledOrCashClosedEntryRefusesChanges()
         Dim browser As New Browser()
-        Dim slno As String = SaveEntry(browser)
-        browser.Open("pettycash.aspx?pccslno=" & slno).Post("hdnedit", "D", "hidReason", "duplicate").Post("txtAmount", "1")
+        Dim slno As String = SaveAndOpen(browser)
+        browser.Post("hdnedit", "D", "hidReason", "duplicate").Post("txtAmount", "1")
         Assert.Contains("Cannot edit, already cancelled", browser.Html)
         Assert.Contains("<button id=""btSave"" onclick=""SaveEntry()"" type=""button"" disabled=""disabled"">", browser.Html)
 
