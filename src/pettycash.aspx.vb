@@ -23,7 +23,7 @@ Partial Class OP_PettyCash
     Inherits System.Web.UI.Page
     Dim _genFun As New GenFunction
     Dim OPPettyCashBLL As New Cylaza.Mediware.CAS.Domain.OPPettyCashBLL
-    Public Shared _decimalCount As Decimal = 2
+    Public _decimalCount As Decimal = 2
     Dim _SettingsBLL As New SettingsBLL
     Dim _HospSettingDto As New HospitalSettingsDto
     Dim objGenFun As New GenFunction
@@ -40,6 +40,7 @@ Partial Class OP_PettyCash
                 Dim hospCriteria As New Criteria
                 hospitalDtos = hospBLL.Retrieve(hospCriteria).ElementAtOrDefault(0)
                 _decimalCount = Convert.ToDecimal(hospitalDtos.HospitalDecimal)
+                ViewState("DecimalCount") = _decimalCount
 
                 txtAmount.Value = FormatNumber(0, Convert.ToInt32(_decimalCount))
                 Dim getDate As Boolean
@@ -56,6 +57,8 @@ Partial Class OP_PettyCash
                 End If
 
                 DdlType.Focus()
+            Else
+                _decimalCount = ViewState("DecimalCount")
             End If
 
 
@@ -152,6 +155,7 @@ Partial Class OP_PettyCash
             Dim dte As DateTime
             Dim OrgDate As DateTime
             Dim AcDate1 As DateTime
+            Dim amount As Decimal
 
             GetOpClose = 0
             PCDate = New DateTime()
@@ -166,7 +170,7 @@ Partial Class OP_PettyCash
                 Exit Sub
             End If
 
-            If Math.Round(Convert.ToDecimal(txtAmount.Value), Convert.ToInt32(_decimalCount)) = 0 Then
+            If Not Decimal.TryParse(txtAmount.Value, amount) OrElse Math.Round(amount, Convert.ToInt32(_decimalCount)) = 0 Then
                 _genFun.RunScript(Me, "ShowError('Warning','Please enter amount');", False)
                 txtAmount.Focus()
                 Exit Sub
@@ -175,6 +179,12 @@ Partial Class OP_PettyCash
             If txtDescription.Value = "" Then
                 _genFun.RunScript(Me, "ShowError('Warning','Please enter description');", False)
                 txtDescription.Focus()
+                Exit Sub
+            End If
+
+            Dim _UserRights As UserRightsDto = New UserProfileDAL().GetUserRightsByUniqueid(Session("UserCode"), "OP", "OPPETTYCASH", Session("HoCode"))
+            If (hdnedit.Value = "S" AndAlso Not _UserRights.Add) OrElse (hdnedit.Value = "E" AndAlso Not _UserRights.Edit) OrElse (hdnedit.Value = "D" AndAlso Not _UserRights.Delete) Then
+                RunScript("ShowError('Warning','You have no rights to do this')")
                 Exit Sub
             End If
 

@@ -114,11 +114,15 @@ Public Class PettyCashTests
     End Sub
 
     <Fact>
-    Public Sub UserWithoutRightsSeesNeitherSaveNorDelete()
+    Public Sub UserWithoutRightsCanNeitherEditNorCancel()
         Dim slno As String = SaveEntry(New Browser())
         Dim clerk As Browser = New Browser("CLERK").Open("pettycash.aspx?pccslno=" & slno)
         Assert.DoesNotContain("id=""btSave""", clerk.Html)
         Assert.DoesNotContain("id=""btDelete""", clerk.Html)
+        For Each mode As String In {"E", "D"}
+            clerk.Open("pettycash.aspx?pccslno=" & slno).Post("hdnedit", mode, "txtAmount", "1")
+        Next
+        Assert.Equal("250.500|NULL", Entry(slno, "concat_ws('|', pcn_amount, pcc_cancel)"))
         Assert.Contains("id=""btSave""", clerk.Open("pettycash.aspx").Html)
     End Sub
 
