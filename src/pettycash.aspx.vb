@@ -27,6 +27,7 @@ Partial Class OP_PettyCash
     Dim _SettingsBLL As New SettingsBLL
     Dim _HospSettingDto As New HospitalSettingsDto
     Dim objGenFun As New GenFunction
+    Dim _UserRights As New UserRightsDto
 
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -182,7 +183,6 @@ Partial Class OP_PettyCash
                 Exit Sub
             End If
 
-            Dim _UserRights As UserRightsDto = New UserProfileDAL().GetUserRightsByUniqueid(Session("UserCode"), "OP", "OPPETTYCASH", Session("HoCode"))
             If (hdnedit.Value = "S" AndAlso Not _UserRights.Add) OrElse (hdnedit.Value = "E" AndAlso Not _UserRights.Edit) OrElse (hdnedit.Value = "D" AndAlso Not _UserRights.Delete) Then
                 RunScript("ShowError('Warning','You have no rights to do this')")
                 Exit Sub
@@ -416,7 +416,6 @@ Partial Class OP_PettyCash
         Dim dt As DataTable = New DataTable()
         Dim sb As New StringBuilder()
 
-        Dim _UserRights As New UserRightsDto
         Dim objUserProfileDAL As New UserProfileDAL
         _UserRights = objUserProfileDAL.GetUserRightsByUniqueid(Session("UserCode"), "OP", "OPPETTYCASH", Session("HoCode"))
         If hdnslno.Value <> "" Then
