@@ -36,11 +36,11 @@ Partial Class OP_PettyCash
 
             If Not IsPostBack Then
                 _HospSettingDto = _SettingsBLL.GetHospitalSettings
-                Dim hospitalDtos As New HospitalDto
+                Dim hospital As New HospitalDto
                 Dim hospBLL As New HospitalBLL
                 Dim hospCriteria As New Criteria
-                hospitalDtos = hospBLL.Retrieve(hospCriteria).ElementAtOrDefault(0)
-                _decimalCount = Convert.ToDecimal(hospitalDtos.HospitalDecimal)
+                hospital = hospBLL.Retrieve(hospCriteria).ElementAtOrDefault(0)
+                _decimalCount = Convert.ToDecimal(hospital.HospitalDecimal)
                 ViewState("DecimalCount") = _decimalCount
 
                 txtAmount.Value = FormatNumber(0, Convert.ToInt32(_decimalCount))
@@ -48,7 +48,7 @@ Partial Class OP_PettyCash
                 Dim dte As DateTime
                 getDate = DateTime.TryParseExact(CDate(OPPettyCashBLL.GetDate()).ToString("dd/MM/yyyy", CultureInfo.InstalledUICulture), "dd/MM/yyyy", CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal, dte)
                 lbldate.InnerText =  dte.ToString("dd/MM/yyyy")
-                lblpettycashno.InnerText = OPPettyCashBLL.GePettyCashNo(Session("HoCode"))
+                lblpettycashno.InnerText = OPPettyCashBLL.GetPettyCashNo(Session("HoCode"))
                 btDelete.Disabled = True
                 btnPrint.Disabled = True
                 If Request("pccslno") <> "" Then
@@ -195,7 +195,7 @@ Partial Class OP_PettyCash
                     Clear()
                     res = DateTime.TryParseExact(CDate(OPPettyCashBLL.GetDate()).ToString("dd/MM/yyyy", CultureInfo.InstalledUICulture), "dd/MM/yyyy", CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal, dte)
                     lbldate.InnerText = dte.ToString("dd/MM/yyyy")
-                    lblpettycashno.InnerText = OPPettyCashBLL.GePettyCashNo(Session("HoCode"))
+                    lblpettycashno.InnerText = OPPettyCashBLL.GetPettyCashNo(Session("HoCode"))
                     RunScript(" $('#divconfirmation').text('Saved successfully. Do you want to print?'); ShowPrintDialog();")
                 Else
                     RunScript("ShowError('Error','Failed to save data')")
@@ -215,7 +215,7 @@ Partial Class OP_PettyCash
                         btDelete.Disabled = True
                         Clear()
                         lbldate.InnerText = _genFun.GetDateString(OPPettyCashBLL.GetDate(), "dd/MM/yyyy")
-                        lblpettycashno.InnerText = OPPettyCashBLL.GePettyCashNo(Session("HoCode"))
+                        lblpettycashno.InnerText = OPPettyCashBLL.GetPettyCashNo(Session("HoCode"))
                         RunScript("ShowError('Info','Data updated successfully')")
                     Else
                         RunScript("ShowError('Error','Failed to update data')")

@@ -7,7 +7,7 @@ Namespace Cylaza.Mediware.CAS.Domain
             Return SqlHelper.GetScalar("SELECT localtimestamp")
         End Function
 
-        Public Function GePettyCashNo(hoCode As String) As Integer
+        Public Function GetPettyCashNo(hoCode As String) As Integer
             Return SqlHelper.GetScalar("SELECT COALESCE(MAX(pc_no), 0) + 1 FROM petty_cash WHERE pcc_mhcode = @p0", hoCode)
         End Function
 
