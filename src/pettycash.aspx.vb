@@ -46,7 +46,7 @@ Partial Class OP_PettyCash
                 txtAmount.Value = FormatNumber(0, Convert.ToInt32(_decimalCount))
                 Dim getDate As Boolean
                 Dim dte As DateTime
-                getDate = DateTime.TryParseExact(CDate(OPPettyCashBLL.GetDate()).ToString("dd/MM/yyyy", CultureInfo.InstalledUICulture), "dd/MM/yyyy", CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal, dte)
+                getDate = DateTime.TryParseExact(OPPettyCashBLL.GetDate().ToString("dd/MM/yyyy", CultureInfo.InstalledUICulture), "dd/MM/yyyy", CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal, dte)
                 lbldate.InnerText =  dte.ToString("dd/MM/yyyy")
                 lblpettycashno.InnerText = OPPettyCashBLL.GetPettyCashNo(Session("HoCode"))
                 btDelete.Disabled = True
@@ -85,7 +85,7 @@ Partial Class OP_PettyCash
 
             If _Hon_FMONTH = 1 Then
                 _FinYr = _Dat.Year
-            ElseIf Convert.ToInt32(_Dat.Month) >= _Hon_FMONTH Then
+            ElseIf _Dat.Month >= _Hon_FMONTH Then
                 _FinYr = _Dat.ToString("yy") & (Convert.ToInt64(_Dat.ToString("yy")) + 1).ToString
             Else
                 _FinYr = (Convert.ToInt64(_Dat.ToString("yy")) - 1).ToString & _Dat.ToString("yy")
@@ -193,7 +193,7 @@ Partial Class OP_PettyCash
                     btnPrint.Disabled = False
                     btDelete.Disabled = True
                     Clear()
-                    res = DateTime.TryParseExact(CDate(OPPettyCashBLL.GetDate()).ToString("dd/MM/yyyy", CultureInfo.InstalledUICulture), "dd/MM/yyyy", CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal, dte)
+                    res = DateTime.TryParseExact(OPPettyCashBLL.GetDate().ToString("dd/MM/yyyy", CultureInfo.InstalledUICulture), "dd/MM/yyyy", CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal, dte)
                     lbldate.InnerText = dte.ToString("dd/MM/yyyy")
                     lblpettycashno.InnerText = OPPettyCashBLL.GetPettyCashNo(Session("HoCode"))
                     RunScript(" $('#divconfirmation').text('Saved successfully. Do you want to print?'); ShowPrintDialog();")
