@@ -151,7 +151,6 @@ Partial Class OP_PettyCash
     Protected Sub btnadvsav_ServerClick(sender As Object, e As EventArgs) Handles btnadvsav.ServerClick
         Try
             Dim GetOpClose As Double
-            Dim PCDate As Date
             Dim res As Boolean
             Dim dte As DateTime
             Dim OrgDate As DateTime
@@ -159,7 +158,6 @@ Partial Class OP_PettyCash
             Dim amount As Decimal
 
             GetOpClose = 0
-            PCDate = New DateTime()
             If txtdoctor.Value = "" Then
                 hdnDocode.Value = ""
             End If
@@ -412,10 +410,6 @@ Partial Class OP_PettyCash
     End Function
 
     Private Sub EditDelRights()
-        Dim MenuBLL As New Cylaza.Mediware.CAS.Domain.MenuBLL
-        Dim dt As DataTable = New DataTable()
-        Dim sb As New StringBuilder()
-
         Dim objUserProfileDAL As New UserProfileDAL
         _UserRights = objUserProfileDAL.GetUserRightsByUniqueid(Session("UserCode"), "OP", "OPPETTYCASH", Session("HoCode"))
         If hdnslno.Value <> "" Then

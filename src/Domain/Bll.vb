@@ -4,9 +4,6 @@ Namespace Cylaza.Mediware.CAS.Domain
     Public Class Criteria
     End Class
 
-    Public Class MenuBLL
-    End Class
-
     Public Class SettingsBLL
         Public Function GetHospitalSettings() As HospitalSettingsDto
             Return New HospitalSettingsDto
